@@ -188,9 +188,11 @@ Public Class Form1
             CheckSavedQuery()
             Exit Sub
         Else
-            ' The first activation after Load consumes IsLoading without fading.
+            ' The first activation after Load consumes IsLoading without fading, and runs a query
+            ' given on the command line or left by the deskbar.
             If IsLoading = True Then
                 IsLoading = False
+                CheckSavedQuery()
             Else
                 FadeIn()
             End If
@@ -501,6 +503,8 @@ Public Class Form1
                 boxAuto.Items.Clear()
                 RelocateForm(SearchBoxRectangle.Size, False)
                 If Engine IsNot Nothing Then Engine = Nothing
+                ' The results are cleared, so the same text typed again searches again.
+                lasttext = ""
             End SyncLock
         Else
             Dim t As String = txtQuery.Text.Trim(CChar(" "))

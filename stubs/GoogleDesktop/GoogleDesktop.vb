@@ -9,7 +9,7 @@ Imports Microsoft.Win32
 ''' writes to HKCU (install_dir, and the API's search_url holding the port and the security token)
 ''' and creates the deskbar's Plugins folder. It answers GDS's XML query API on 127.0.0.1 by
 ''' searching the files of one folder for real.
-''' Usage: GoogleDesktop.exe [folder] [/port:N] [/startup]. Without a folder it serves the one it
+''' Usage: GoogleDesktop.exe [folder] [/port:N] [/startup]. Without them it serves the folder and port it
 ''' served last time.
 ''' </summary>
 Module GoogleDesktop
@@ -21,6 +21,15 @@ Module GoogleDesktop
 
     Sub Main(ByVal args() As String)
         Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(GdsKey)
+        Dim api As RegistryKey = key.CreateSubKey("API")
+        Dim old As String = CStr(api.GetValue("search_url", ""))
+        ' The port and token are kept from an earlier start, so a search URL saved in settings stays valid.
+        If old.Contains("&s=") AndAlso old.EndsWith("?q=") Then
+            Port = New Uri(old).Port
+            Token = old.Substring(old.IndexOf("&s=") + 3, old.Length - old.IndexOf("&s=") - 6)
+        Else
+            Token = Guid.NewGuid.ToString("N")
+        End If
         For Each a As String In args
             If a.StartsWith("/port:") Then
                 Port = CInt(a.Substring(6))
@@ -32,14 +41,6 @@ Module GoogleDesktop
         key.SetValue("index_dir", Folder)
         key.SetValue("install_dir", AppDomain.CurrentDomain.BaseDirectory)
 
-        ' The token is kept from an earlier start, so a search URL saved in settings stays valid.
-        Dim api As RegistryKey = key.CreateSubKey("API")
-        Dim old As String = CStr(api.GetValue("search_url", ""))
-        If old.Contains("&s=") AndAlso old.EndsWith("?q=") Then
-            Token = old.Substring(old.IndexOf("&s=") + 3, old.Length - old.IndexOf("&s=") - 6)
-        Else
-            Token = Guid.NewGuid.ToString("N")
-        End If
         api.SetValue("search_url", "http://127.0.0.1:" & Port & "/search&s=" & Token & "?q=")
         api.Close()
         key.Close()
