@@ -68,8 +68,8 @@ Public Module Harness
         UiThread.IsBackground = True
         UiThread.Start()
         Assert.True(WaitFor(Function() MainForm IsNot Nothing AndAlso MainForm.IsHandleCreated AndAlso MainForm.Visible))
-        ' The first activation after the start sets IsLoading back.
-        WaitFor(Function() Not CBool(OnUi(Function() Field(MainForm, "IsLoading"))), 3)
+        ' The first activation runs the query of the command line, here the test runner's.
+        Assert.True(WaitFor(Function() MainForm.comQuery = ""))
     End Sub
 
     ''' <summary>
@@ -115,7 +115,7 @@ Public Module Harness
     End Sub
 
     ''' <summary>
-    ''' Clicks a skin button: the pointer is put on it and the form's Click handler runs.
+    ''' Clicks a skin button: the pointer is put on its middle and the form's Click handler runs.
     ''' </summary>
     Public Sub ClickSkinButton(ByVal frm As Form, ByVal name As String)
         Dim buttons As ButtonCollection = If(frm Is MainForm, Skin.ButtonsSearchBox, Skin.Buttons)
@@ -124,7 +124,7 @@ Public Module Harness
                 OnUi(Sub()
                          Dim x As Integer = b.Location.X
                          If b.Anchor = AnchorStyles.Right Then x = frm.ClientSize.Width - x
-                         Cursor.Position = frm.PointToScreen(New Point(x + 2, b.Location.Y + 2))
+                         Cursor.Position = frm.PointToScreen(New Point(x + b.Size.Width \ 2, b.Location.Y + b.Size.Height \ 2))
                      End Sub)
                 CallPrivate(frm, frm.Name & "_Click", Nothing, EventArgs.Empty)
                 Exit Sub
@@ -177,7 +177,7 @@ Public Module Harness
         Thread.Sleep(600)
         OnUi(Sub() ResultsForm.lblStatus.Text = "")
         OnUi(Sub() MainForm.txtQuery.Text = query)
-        Assert.True(WaitFor(Function() CStr(OnUi(Function() ResultsForm.lblStatus.Text)).EndsWith("results shown")))
+        Assert.True(WaitFor(Function() Engine IsNot Nothing AndAlso Engine.Query = query AndAlso CStr(OnUi(Function() ResultsForm.lblStatus.Text)).EndsWith("results shown")))
     End Sub
 
     Public Function ListedNames() As String()

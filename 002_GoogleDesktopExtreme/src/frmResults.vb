@@ -237,7 +237,7 @@ Public Class frmResults
                     If thumbnails Then
                         Try
                             Using img As Image = Image.FromFile(r.Url)
-                                imgThumbnails.Images.Add(img)
+                                imgThumbnails.Images.Add(img.GetThumbnailImage(96, 96, Nothing, IntPtr.Zero))
                             End Using
                             item.ImageIndex = imgThumbnails.Images.Count - 1
                         Catch ex As Exception
