@@ -19,7 +19,15 @@ runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')x
 # The opener hook and the stand-in opener record what the program opens; the update server
 # stand-in, when a test starts it, is reached as the proxy.
 GDX_OPENED=$(mktemp -u /tmp/gdx-opened.XXXXXX) LD_PRELOAD=$PWD/stubs/Opener/gdx-open.so PATH=$PWD/stubs/Opener:$PATH \
-  http_proxy=http://127.0.0.1:8642/ mono "$runner" tests/bin/Debug/net48/GDX.Tests.dll -parallel none -noappdomain -xml "$results" "$@"
+  http_proxy=http://127.0.0.1:8642/ mono "$runner" tests/bin/Debug/net48/GDX.Tests.dll -parallel none -noappdomain -xml "$results" "$@" &
+runner_pid=$!
+# Mono's WinForms may keep the runner from exiting after it wrote the results: it gets 10 s.
+for i in $(seq 900); do
+  kill -0 $runner_pid 2>/dev/null || break
+  if grep -q "</assemblies>" "$results" 2>/dev/null; then sleep 10; kill $runner_pid 2>/dev/null; break; fi
+  sleep 1
+done
+kill $runner_pid 2>/dev/null
 
 pkill -f stubs/GoogleDesktop/bin 2>/dev/null
 pkill -f UpdateServer.exe 2>/dev/null

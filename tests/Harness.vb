@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports Google_Desktop_Extreme
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

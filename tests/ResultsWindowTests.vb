@@ -1,5 +1,3 @@
-Imports Google_Desktop_Extreme
-
 ''' <summary>
 ''' The results window's jobs: the list and its filters, the group buttons, opening results, the
 ''' web search link, the window buttons and tabs, resizing, and what it keeps after a restart.
@@ -97,13 +95,15 @@ Public Class ResultsWindowTests
     Public Sub Resize_DraggingTheRightEdgeWidensTheWindowAndColumnWidthsAreKept()
         StartProgram(fresh:=True)
         OnUi(Sub() ResultsForm.Location = New Point(100, 100))
-        Dim width As Integer = CInt(OnUi(Function() ResultsForm.Width))
-        OnUi(Sub() Cursor.Position = New Point(ResultsForm.Right - 1, ResultsForm.Top + ResultsForm.Height \ 2))
+        Thread.Sleep(500)
+        Dim bounds As Rectangle = CType(OnUi(Function() ResultsForm.Bounds), Rectangle)
+        OnUi(Sub() Cursor.Position = New Point(bounds.Right - 1, bounds.Top + bounds.Height \ 2))
         CallPrivate(ResultsForm, "frmResults_MouseDown", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        OnUi(Sub() Cursor.Position = New Point(Cursor.Position.X + 50, Cursor.Position.Y))
+        Assert.Equal(WindowEdge.Right, Field(ResultsForm, "DragEdge"))
+        OnUi(Sub() Cursor.Position = New Point(bounds.Right + 49, bounds.Top + bounds.Height \ 2))
         CallPrivate(ResultsForm, "frmResults_MouseMove", Nothing, New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0))
         CallPrivate(ResultsForm, "frmResults_MouseUp", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        Assert.Equal(width + 49, OnUi(Function() ResultsForm.Width))
+        Assert.Equal(bounds.Width + 50, OnUi(Function() ResultsForm.Width))
 
         OnUi(Sub() ResultsForm.listResults.Columns(1).Width = 123)
         StopProgram()

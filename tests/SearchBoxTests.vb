@@ -1,5 +1,3 @@
-Imports Google_Desktop_Extreme
-
 ''' <summary>
 ''' The search box's jobs: start, real-time and full search, autocomplete, clear, show and hide,
 ''' dragging, the tray menu and the deskbar query.

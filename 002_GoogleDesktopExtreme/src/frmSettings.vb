@@ -89,7 +89,7 @@ Public Class frmSettings
                 ' The font is read back from the results list, where btnFont_Click already applied
                 ' it. Settings is named explicitly because this inner With hides the outer one.
                 With ResultsForm.listResults.Font
-                    Settings.ResultsFontFamilyName = .FontFamily.ToString
+                    Settings.ResultsFontFamilyName = .FontFamily.Name
                     Settings.ResultsFontSize = .Size
                     Settings.ResultsFontStyle = .Style
                 End With

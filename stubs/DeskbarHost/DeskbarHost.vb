@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports Google.Desktop
-
 ''' <summary>
 ''' STAND-IN for GDS's deskbar, as a short example host: it loads the plug-in GDXDeskbar.dll from
 ''' its own folder, prints its Title and output type, and hands it the query given on the command

@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Xml.Linq
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' STAND-IN for the Google Desktop Search service (GDS), which can't be had here. Run as
 ''' GoogleDesktop.exe, so its process is "GoogleDesktop". At start it writes what GDS's install
@@ -39,7 +34,7 @@ Module GoogleDesktop
         Next
         If Folder Is Nothing Then Folder = CStr(key.GetValue("index_dir", Environment.CurrentDirectory))
         key.SetValue("index_dir", Folder)
-        key.SetValue("install_dir", AppDomain.CurrentDomain.BaseDirectory)
+        key.SetValue("install_dir", Path.GetDirectoryName(Process.GetCurrentProcess.MainModule.FileName) & Path.DirectorySeparatorChar)
 
         api.SetValue("search_url", "http://127.0.0.1:" & Port & "/search&s=" & Token & "?q=")
         api.Close()

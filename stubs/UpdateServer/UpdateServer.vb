@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-
 ''' <summary>
 ''' STAND-IN for the program's update server, which can't be reached here. It answers the update
 ''' check's URL (…/software/gdx_latest_version.txt) with the version it is given, and anything else
