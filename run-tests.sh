@@ -32,7 +32,7 @@ kill $runner_pid 2>/dev/null
 pkill -f stubs/GoogleDesktop/bin 2>/dev/null
 pkill -f UpdateServer.exe 2>/dev/null
 kill $xvfb 2>/dev/null
-passed=$(grep -o 'passed="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*')
-failed=$(grep -o 'failed="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*')
+passed=$(grep -ao 'passed="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*')
+failed=$(grep -ao 'failed="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*')
 echo "${passed:-0} passed, ${failed:-1} failed"
 [ "${failed:-1}" = 0 ]

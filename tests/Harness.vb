@@ -60,6 +60,8 @@ Public Module Harness
                                   invoker.CreateControl()
                                   GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, invoker)
                                   Module1.Main()
+                                  ' The process would end here; the results window goes with it.
+                                  ResultsForm.Dispose()
                               End Sub)
         UiThread.SetApartmentState(ApartmentState.STA)
         UiThread.IsBackground = True

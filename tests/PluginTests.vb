@@ -17,13 +17,11 @@ Public Class PluginTests
     ''' The deskbar host example, run as its own process as the deskbar is: what it printed.
     ''' </summary>
     Function RunHost(ByVal query As String) As String()
-        Dim info As New ProcessStartInfo("mono", """" & Root & "/stubs/DeskbarHost/bin/Debug/net48/DeskbarHost.exe"" " & query)
-        info.UseShellExecute = False
-        info.RedirectStandardOutput = True
-        Dim host As Process = Process.Start(info)
-        Dim output As String = host.StandardOutput.ReadToEnd()
-        host.WaitForExit()
-        Return output.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        ' Its output goes to a file: the program that it starts keeps what it inherits open.
+        Dim output As String = Path.GetTempFileName()
+        Dim host As Process = Process.Start("sh", "-c ""mono '" & Root & "/stubs/DeskbarHost/bin/Debug/net48/DeskbarHost.exe' " & query & " > '" & output & "'""")
+        Assert.True(host.WaitForExit(30000))
+        Return File.ReadAllLines(output)
     End Function
 
     <Fact>
@@ -40,6 +38,7 @@ Public Class PluginTests
             Assert.True(WaitFor(Function() Not File.Exists(QueryFile), 20))
             ' Running: the deskbar has the focus, then the program is brought forward.
             Process.Start("xdotool", "search --onlyvisible --name ""Results$"" windowactivate").WaitForExit()
+            Thread.Sleep(1000)
             Assert.Equal("budget", RunHost("budget").Last)
             Assert.True(WaitFor(Function() Not File.Exists(QueryFile), 20))
             Assert.Equal(1, Process.GetProcessesByName("Google Desktop Extreme").Length)

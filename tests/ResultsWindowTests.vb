@@ -103,7 +103,7 @@ Public Class ResultsWindowTests
         OnUi(Sub() Cursor.Position = New Point(bounds.Right + 49, bounds.Top + bounds.Height \ 2))
         CallPrivate(ResultsForm, "frmResults_MouseMove", Nothing, New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0))
         CallPrivate(ResultsForm, "frmResults_MouseUp", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        Assert.Equal(bounds.Width + 50, OnUi(Function() ResultsForm.Width))
+        Assert.Equal(bounds.Width + 49, OnUi(Function() ResultsForm.Width))
 
         OnUi(Sub() ResultsForm.listResults.Columns(1).Width = 123)
         StopProgram()

@@ -8,7 +8,7 @@ Module AppActivateStandIn
 
     Public Sub AppActivate(ByVal Title As String)
         Dim pattern As String = "^" & Text.RegularExpressions.Regex.Escape(Title) & "$"
-        Dim xdotool As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name """ & pattern & """ windowactivate --sync") With {.UseShellExecute = False})
+        Dim xdotool As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name """ & pattern & """ windowactivate") With {.UseShellExecute = False})
         xdotool.WaitForExit()
         If xdotool.ExitCode <> 0 Then Throw New ArgumentException("Process '" & Title & "' was not found.")
     End Sub
