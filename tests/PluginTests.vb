@@ -24,6 +24,17 @@ Public Class PluginTests
         Return File.ReadAllLines(output)
     End Function
 
+    Function Xdotool(ByVal args As String) As String
+        Dim info As New ProcessStartInfo("xdotool", args)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Dim p As Process = Process.Start(info)
+        Dim output As String = p.StandardOutput.ReadToEnd().Trim
+        p.WaitForExit()
+        Thread.Sleep(300)
+        Return output
+    End Function
+
     <Fact>
     Public Sub Run_StartsTheProgramOrBringsItForwardWithTheQuery()
         ' The program is started as a user starts it; the one in this process would share its title.
@@ -37,8 +48,7 @@ Public Class PluginTests
             Assert.True(WaitFor(Function() Process.GetProcessesByName("Google Desktop Extreme").Length = 1, 20))
             Assert.True(WaitFor(Function() Not File.Exists(QueryFile), 20))
             ' Running: the deskbar has the focus, then the program is brought forward.
-            Process.Start("xdotool", "search --onlyvisible --name ""Results$"" windowactivate").WaitForExit()
-            Thread.Sleep(1000)
+            Assert.True(WaitFor(Function() Xdotool("search --onlyvisible --name ""Results$"" windowactivate getactivewindow getwindowname").EndsWith("Results")))
             Assert.Equal("budget", RunHost("budget").Last)
             Assert.True(WaitFor(Function() Not File.Exists(QueryFile), 20))
             Assert.Equal(1, Process.GetProcessesByName("Google Desktop Extreme").Length)
