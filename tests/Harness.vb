@@ -34,7 +34,14 @@ Public Module Harness
             End Using
         End If
         Process.Start(Path.Combine(Root, "stubs/GoogleDesktop/bin/Debug/net48/GoogleDesktop.exe"), """" & Docs & """ /port:4665")
-        WaitFor(Function() GetSecurityToken().Contains(":4665/"))
+        ' Read without GetSecurityToken, which shows a message box while the key is missing.
+        Assert.True(WaitFor(Function()
+                                Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Google\Google Desktop\API\")
+                                If key Is Nothing Then Return False
+                                Dim url As String = CStr(key.GetValue("search_url", ""))
+                                key.Close()
+                                Return url.Contains(":4665/")
+                            End Function))
     End Sub
 
     Public ReadOnly Property Running() As Boolean
