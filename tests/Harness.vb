@@ -60,6 +60,7 @@ Public Module Harness
         StopProgram()
         If fresh AndAlso Directory.Exists(setlocation) Then Directory.Delete(setlocation, True)
         MainForm = Nothing
+        SettingsForm = Nothing
         UiThread = New Thread(Sub()
                                   ' Mono's WindowsFormsSynchronizationContext posts through one control made
                                   ' on the first UI thread; a later run of Main needs one of its own.
@@ -83,6 +84,7 @@ Public Module Harness
     ''' </summary>
     Public Sub StopProgram()
         If Not Running Then Exit Sub
+        WaitForSettingsLoop()
         MainForm.BeginInvoke(New MethodInvoker(AddressOf MainForm.MenuItem2.PerformClick))
         Assert.True(UiThread.Join(20000))
     End Sub
@@ -149,9 +151,27 @@ Public Module Harness
                                 Return box IsNot Nothing
                             End Function))
         Dim text As String = CStr(Field(box, "msgbox_text"))
-        box.Invoke(Sub() box.DialogResult = answer)
+        OnUi(Sub() box.DialogResult = answer)
         Return text
     End Function
+
+    ''' <summary>
+    ''' The settings dialog once it is shown; before its handle exists, its Invoke would run on the
+    ''' caller's thread.
+    ''' </summary>
+    Public Function ShownSettings() As frmSettings
+        Assert.True(WaitFor(Function() SettingsForm IsNot Nothing AndAlso SettingsForm.Visible))
+        Assert.True(CBool(OnUi(Function() SettingsForm.IsHandleCreated)))
+        Return SettingsForm
+    End Function
+
+    ''' <summary>
+    ''' Waits until the settings dialog's own message loop has ended: an Exit taken by that loop
+    ''' would end only it.
+    ''' </summary>
+    Public Sub WaitForSettingsLoop()
+        Assert.True(WaitFor(Function() SettingsForm Is Nothing OrElse Not SettingsForm.IsHandleCreated))
+    End Sub
 
     Public Function OpenForm(ByVal match As Func(Of Form, Boolean)) As Form
         Try

@@ -48,7 +48,7 @@ Public Class PluginTests
             Assert.True(WaitFor(Function() Process.GetProcessesByName("Google Desktop Extreme").Length = 1, 20))
             Assert.True(WaitFor(Function() Not File.Exists(QueryFile), 20))
             ' Running: the deskbar has the focus, then the program is brought forward.
-            Assert.True(WaitFor(Function() Xdotool("search --onlyvisible --name ""Results$"" windowactivate getactivewindow getwindowname").EndsWith("Results")))
+            Assert.True(WaitFor(Function() Xdotool("search --onlyvisible --name ""Results$"" windowactivate --sync getactivewindow getwindowname").EndsWith("Results")))
             Assert.Equal("budget", RunHost("budget").Last)
             Assert.True(WaitFor(Function() Not File.Exists(QueryFile), 20))
             Assert.Equal(1, Process.GetProcessesByName("Google Desktop Extreme").Length)

@@ -80,8 +80,8 @@ Public Class ResultsWindowTests
         ClickSkinButton(ResultsForm, "Maximize")
         Assert.True(WaitFor(Function() Screen.PrimaryScreen.Bounds.Size.Equals(OnUi(Function() ResultsForm.Size))))
         ResultsForm.BeginInvoke(New MethodInvoker(Sub() ClickSkinButton(ResultsForm, "Settings")))
-        Assert.True(WaitFor(Function() SettingsForm IsNot Nothing AndAlso SettingsForm.Visible))
-        SettingsForm.Invoke(New MethodInvoker(AddressOf SettingsForm.Close))
+        OnUi(AddressOf ShownSettings.Close)
+        WaitForSettingsLoop()
         Settings.CloseToTray = True
         ClickSkinButton(ResultsForm, "Quit")
         Assert.Equal(0.0, OnUi(Function() MainForm.Opacity + ResultsForm.Opacity))

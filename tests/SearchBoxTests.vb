@@ -134,8 +134,7 @@ Public Class SearchBoxTests
         OnUi(Sub() MainForm.MenuItem1.PerformClick())
         Assert.Equal("http://www.jalvevio.com" & vbLf, TakeOpened())
         MainForm.BeginInvoke(New MethodInvoker(AddressOf MainForm.MenuItem4.PerformClick))
-        Assert.True(WaitFor(Function() SettingsForm IsNot Nothing AndAlso SettingsForm.Visible))
-        SettingsForm.Invoke(New MethodInvoker(AddressOf SettingsForm.Close))
+        OnUi(AddressOf ShownSettings.Close)
     End Sub
 
     <Fact>

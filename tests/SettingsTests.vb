@@ -7,32 +7,27 @@ Public Class SettingsTests
     Function OpenSettings() As frmSettings
         StartProgram()
         MainForm.BeginInvoke(New MethodInvoker(AddressOf MainForm.MenuItem4.PerformClick))
-        Assert.True(WaitFor(Function() SettingsForm IsNot Nothing AndAlso SettingsForm.Visible))
-        Return SettingsForm
+        Return ShownSettings()
     End Function
-
-    Sub OnDialog(ByVal dialog As Form, ByVal a As Action)
-        dialog.Invoke(a)
-    End Sub
 
     <Fact>
     Public Sub Dialog_ShowsSettingsAndOkKeepsThemAfterARestart()
         StartProgram(fresh:=True)
         Dim dialog As frmSettings = OpenSettings()
         Dim mono As Font = New Font(FontFamily.GenericMonospace, 10)
-        OnDialog(dialog, Sub()
-                             Assert.Equal(1000D, dialog.numFull.Value)
-                             Assert.Equal("30", dialog.txtDays.Text)
-                             Assert.Equal(Settings.SecurityToken, dialog.txtURL.Text)
-                             Assert.Equal("Default", dialog.boxSkin.Text)
-                             Assert.StartsWith("Google Desktop Extreme Version ", dialog.lblVersion.Text)
-                             dialog.numFull.Value = 250
-                             dialog.txtDays.Text = "7"
-                             dialog.chkFullPath.Checked = True
-                             ' As the font dialog's OK does.
-                             ResultsForm.listResults.Font = mono
-                             dialog.btnOK.PerformClick()
-                         End Sub)
+        OnUi(Sub()
+                 Assert.Equal(1000D, dialog.numFull.Value)
+                 Assert.Equal("30", dialog.txtDays.Text)
+                 Assert.Equal(Settings.SecurityToken, dialog.txtURL.Text)
+                 Assert.Equal("Default", dialog.boxSkin.Text)
+                 Assert.StartsWith("Google Desktop Extreme Version ", dialog.lblVersion.Text)
+                 dialog.numFull.Value = 250
+                 dialog.txtDays.Text = "7"
+                 dialog.chkFullPath.Checked = True
+                 ' As the font dialog's OK does.
+                 ResultsForm.listResults.Font = mono
+                 dialog.btnOK.PerformClick()
+             End Sub)
         Assert.False(dialog.Visible)
         StopProgram()
         StartProgram()
@@ -47,12 +42,12 @@ Public Class SettingsTests
         StartProgram(fresh:=True)
         Settings.MaximumFullResults = 42
         Dim dialog As frmSettings = OpenSettings()
-        OnDialog(dialog, Sub()
-                             dialog.txtDays.Text = "week"
-                             dialog.btnApply.PerformClick()
-                         End Sub)
+        OnUi(Sub()
+                 dialog.txtDays.Text = "week"
+                 dialog.btnApply.PerformClick()
+             End Sub)
         Assert.Equal({1000, 30}, {Settings.MaximumFullResults, Settings.DateFilterDays})
-        OnDialog(dialog, AddressOf dialog.Close)
+        OnUi(AddressOf dialog.Close)
     End Sub
 
     <Fact>
@@ -63,24 +58,24 @@ Public Class SettingsTests
         Settings.SecurityToken = ""
         TakeOpened()
         Dim dialog As frmSettings = OpenSettings()
-        OnDialog(dialog, Sub() dialog.TabControl1.SelectedTab = dialog.tabSearch)
+        OnUi(Sub() dialog.TabControl1.SelectedTab = dialog.tabSearch)
         dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.btnClear.PerformClick))
         Assert.Equal("Are you sure?", AnswerMessageBox(DialogResult.No))
         Assert.Equal(1, AutoCompleteTable.Count)
         dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.btnClear.PerformClick))
         AnswerMessageBox(DialogResult.Yes)
         Assert.True(WaitFor(Function() AutoCompleteTable.Count = 0))
-        OnDialog(dialog, Sub()
-                             dialog.btnResetURL.PerformClick()
-                             Assert.Equal(GetSecurityToken(), dialog.txtURL.Text)
-                             Assert.Contains("Loading settings", dialog.txtLog.Text)
-                             dialog.TabControl1.SelectedTab = dialog.tabAbout
-                             dialog.btnPayPal.PerformClick()
-                             dialog.TabControl1.SelectedTab = dialog.tabPartners
-                             dialog.btnEmusic.PerformClick()
-                             ' Help also closes the dialog, as its DialogResult says.
-                             dialog.btnHelp.PerformClick()
-                         End Sub)
+        OnUi(Sub()
+                 dialog.btnResetURL.PerformClick()
+                 Assert.Equal(GetSecurityToken(), dialog.txtURL.Text)
+                 Assert.Contains("Loading settings", dialog.txtLog.Text)
+                 dialog.TabControl1.SelectedTab = dialog.tabAbout
+                 dialog.btnPayPal.PerformClick()
+                 dialog.TabControl1.SelectedTab = dialog.tabPartners
+                 dialog.btnEmusic.PerformClick()
+                 ' Help also closes the dialog, as its DialogResult says.
+                 dialog.btnHelp.PerformClick()
+             End Sub)
         Dim opened() As String = TakeOpened().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.StartsWith("https://www.paypal.com/", opened(0))
         Assert.StartsWith("http://service.bfast.com/", opened(1))
