@@ -132,7 +132,10 @@ Public Module Harness
                 OnUi(Sub()
                          Dim x As Integer = b.Location.X
                          If b.Anchor = AnchorStyles.Right Then x = frm.ClientSize.Width - x
-                         Cursor.Position = frm.PointToScreen(New Point(x + b.Size.Width \ 2, b.Location.Y + b.Size.Height \ 2))
+                         Dim center As New Point(x + b.Size.Width \ 2, b.Location.Y + b.Size.Height \ 2)
+                         ' A control over the button's center would take a user's click.
+                         Assert.Null(frm.GetChildAtPoint(center))
+                         Cursor.Position = frm.PointToScreen(center)
                      End Sub)
                 CallPrivate(frm, frm.Name & "_Click", Nothing, EventArgs.Empty)
                 Exit Sub

@@ -63,8 +63,24 @@ Public Class frmResults
             HoverButtons(i) = CType(Image.FromFile(skindir & st & "hover" & ext), Bitmap)
             ActiveButtons(i) = CType(Image.FromFile(skindir & st & "active" & ext), Bitmap)
         Next
+        FitSearchWebLink(skin)
 
         Me.Invalidate()
+    End Sub
+
+    Private Sub frmResults_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono scales the designer's controls to its font only now, after the first LoadSkin.
+        FitSearchWebLink(Skin)
+    End Sub
+
+    ''' <summary>
+    ''' Ends the web search link where a skin button beside it begins, so the link never covers it.
+    ''' </summary>
+    Private Sub FitSearchWebLink(ByVal skin As SkinInfo)
+        For Each button As ButtonInfo In skin.Buttons
+            Dim buttonBounds As New Rectangle(button.Location, button.Size)
+            If button.Anchor = AnchorStyles.Left AndAlso buttonBounds.X > lblSearchWeb.Left AndAlso buttonBounds.IntersectsWith(lblSearchWeb.Bounds) Then lblSearchWeb.Width = buttonBounds.X - lblSearchWeb.Left
+        Next
     End Sub
 
     Private Sub frmResults_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
