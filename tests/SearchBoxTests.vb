@@ -63,6 +63,16 @@ Public Class SearchBoxTests
         PressKey(MainForm, "boxAuto_KeyDown", Keys.Enter)
         Assert.True(WaitFor(Function() Engine IsNot Nothing AndAlso Engine.Query = "report tune"))
         Assert.True(WaitFor(Function() ListedNames().SequenceEqual({"report tune.mp3"})))
+        ' Enter on a suggestion runs the full search alone: no real-time search replaces it.
+        Settings.MaximumRealTimeResults = 1
+        AddAutoCompleteValue("report")
+        TypeQuery("rep")
+        OnUi(Sub() MainForm.boxAuto.SelectedIndex = MainForm.boxAuto.Items.IndexOf("report"))
+        PressKey(MainForm, "boxAuto_KeyDown", Keys.Enter)
+        Assert.True(WaitFor(Function() ListedNames().SequenceEqual(AllRecent)))
+        Thread.Sleep(1000)
+        Assert.Equal(AllRecent, ListedNames())
+        Settings.MaximumRealTimeResults = 100
     End Sub
 
     <Fact>
@@ -76,6 +86,9 @@ Public Class SearchBoxTests
         PressKey(MainForm, "txtQuery_KeyDown", Keys.Escape)
         Assert.Equal("", OnUi(Function() MainForm.txtQuery.Text & ResultsForm.lblSearchWeb.Text & ResultsForm.lblStatus.Text))
         Assert.Empty(ListedNames())
+        ' The same text typed again at once searches again.
+        OnUi(Sub() MainForm.txtQuery.Text = "report")
+        Assert.True(WaitFor(Function() ListedNames().SequenceEqual(AllRecent)))
     End Sub
 
     <Fact>

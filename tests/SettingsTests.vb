@@ -38,15 +38,18 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub Apply_WithANonNumericDateFilterFallsBackToTheDefaults()
+    Public Sub Ok_WithANonNumericDateFilterSaysSoSavesNothingAndStaysOpen()
         StartProgram(fresh:=True)
         Settings.MaximumFullResults = 42
         Dim dialog As frmSettings = OpenSettings()
         OnUi(Sub()
+                 dialog.numFull.Value = 50
                  dialog.txtDays.Text = "week"
-                 dialog.btnApply.PerformClick()
              End Sub)
-        Assert.Equal({1000, 30}, {Settings.MaximumFullResults, Settings.DateFilterDays})
+        dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.btnOK.PerformClick))
+        Assert.Contains("number of days", AnswerMessageBox(DialogResult.OK))
+        Assert.Equal({42, 30}, {Settings.MaximumFullResults, Settings.DateFilterDays})
+        Assert.True(CBool(OnUi(Function() dialog.Visible AndAlso dialog.numFull.Value = 50)))
         OnUi(AddressOf dialog.Close)
     End Sub
 

@@ -21,6 +21,7 @@ Partial Public Class CustomListView
         Dim r As New RectangleF(0.0F, 0.0F, 50.0F, 50.0F)
 
         g.FillRectangle(br, r)
+        br.Dispose()
 
     End Sub 'OnPaint
 End Class

@@ -330,7 +330,9 @@ Public Class Form1
             Case Keys.Tab
                 If boxAuto.SelectedIndex >= 0 Then txtQuery.Text = CType(boxAuto.SelectedItem, String) : txtQuery.Focus()
             Case Keys.Enter
-                If boxAuto.SelectedIndex >= 0 Then txtQuery.Text = CType(boxAuto.SelectedItem, String) : RunFullSearch(txtQuery.Text, Settings.MaximumFullResults, "full") : txtQuery.Focus()
+                ' Setting the text started both timers; they are stopped so no real-time search
+                ' replaces the full one.
+                If boxAuto.SelectedIndex >= 0 Then txtQuery.Text = CType(boxAuto.SelectedItem, String) : tmrRealTime.Enabled = False : tmrInactivity.Enabled = False : RunFullSearch(txtQuery.Text, Settings.MaximumFullResults, "full") : txtQuery.Focus()
             Case Keys.Up
                 ' Up from the first suggestion returns focus to the query box.
                 If boxAuto.SelectedIndex = 0 Then txtQuery.Focus()
@@ -370,6 +372,9 @@ Public Class Form1
 
     Private Sub txtQuery_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQuery.TextChanged
         ResultsForm.QueryText = txtQuery.Text
+        ' An emptied box (delete, Escape, Clear, fade out) has no results, so the same text typed
+        ' again searches again.
+        If txtQuery.Text = "" Then lasttext = ""
         tmrRealTime.Start()
         tmrInactivity.Start()
     End Sub
@@ -503,8 +508,6 @@ Public Class Form1
                 boxAuto.Items.Clear()
                 RelocateForm(SearchBoxRectangle.Size, False)
                 If Engine IsNot Nothing Then Engine = Nothing
-                ' The results are cleared, so the same text typed again searches again.
-                lasttext = ""
             End SyncLock
         Else
             Dim t As String = txtQuery.Text.Trim(CChar(" "))

@@ -213,10 +213,9 @@ Module Module1
         If d <= Today Then
             Dim temp As String = Settings.CheckLatestVersion("http://www.gdx-updates.example/software/gdx_latest_version.txt")
             Dim ver As String = Application.ProductVersion
-            ' Any difference counts, not only a newer number. If the fetched version equals the
-            ' running one, LastUpdateCheck is left as it was, so the remote check repeats at every
-            ' later exit. The same happens when a skipped version is seen again, because the
-            ' method leaves before LastUpdateCheck is set.
+            ' The check counts as done whatever it finds, so the next one is 14 days on.
+            Settings.LastUpdateCheck = Today
+            ' Any difference counts, not only a newer number.
             If temp <> ver Then
                 'if temp = version in settings, and settings is set to ignore this, then skip this
                 If temp = Settings.NewestVersion AndAlso Settings.SkipVersion Then Exit Sub
@@ -244,7 +243,6 @@ Module Module1
                     Case Windows.Forms.DialogResult.Ignore
                     Case Windows.Forms.DialogResult.Retry
                 End Select
-                Settings.LastUpdateCheck = Today
             End If
         End If
     End Sub
@@ -558,6 +556,9 @@ Module Module1
 
             sw.Close()
         Catch ex As Exception
+            UpdateLog(ex.ToString)
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -661,6 +662,9 @@ Module Module1
 
             sw.Close()
         Catch ex As Exception
+            UpdateLog(ex.ToString)
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -843,6 +847,9 @@ Module Module1
 
             sw.Close()
         Catch ex As Exception
+            UpdateLog(ex.ToString)
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -919,7 +926,7 @@ Module Module1
         If text.Length = 0 Then Return Nothing
 
         Try
-            text.Trim()
+            text = text.Trim()
             Dim temp() As DictionaryEntry
             ReDim temp(AutoCompleteTable.Count - 1)
             AutoCompleteTable.CopyTo(temp, 0)
@@ -1179,6 +1186,8 @@ Module Module1
         Dim pname As String
         For i As Integer = 0 To procs.Length - 1
             Try
+                ' The id names the process when its name cannot be read.
+                pname = CStr(procs(i).Id)
                 pname = procs(i).ProcessName
                 ' Every process whose name contains "GoogleDesktop" (case-sensitive) is stopped,
                 ' except one named exactly "GoogleDesktopDisplay". Failures are caught per

@@ -132,16 +132,17 @@ Public Class SkinInfo
 #End Region
 
     ''' <summary>
-    ''' Any failure while writing is caught here and not passed back to the caller.
+    ''' Any failure while writing is written to the log and not passed back to the caller.
     ''' </summary>
     Public Sub SerializeSkin(ByVal skinfile As String)
         Try
             Dim ser As New XmlSerializer(GetType(SkinInfo))
             ' FileMode.Create replaces any existing file with this name.
-            Dim fs As New FileStream(skinfile, FileMode.Create)
-            ser.Serialize(fs, Me)
-            fs.Close()
+            Using fs As New FileStream(skinfile, FileMode.Create)
+                ser.Serialize(fs, Me)
+            End Using
         Catch ex As Exception
+            UpdateLog(ex.ToString)
         End Try
     End Sub
 
@@ -154,9 +155,9 @@ Public Class SkinInfo
         Try
             Dim newconfig As SkinInfo
             Dim ser As New XmlSerializer(GetType(SkinInfo))
-            Dim fs As New FileStream(skinfile, FileMode.Open)
-            newconfig = CType(ser.Deserialize(fs), SkinInfo)
-            fs.Close()
+            Using fs As New FileStream(skinfile, FileMode.Open)
+                newconfig = CType(ser.Deserialize(fs), SkinInfo)
+            End Using
             Return newconfig
         Catch ex As Exception
             UpdateLog(ex.ToString)

@@ -47,10 +47,15 @@ Public Class frmSettings
     End Sub
 
     ''' <summary>
-    ''' Any exception in the Try block, such as a non-numeric txtDays or no skin selected, resets
-    ''' the settings listed in the Catch to defaults.
+    ''' A non-numeric txtDays or no skin selected is shown to the user, and nothing is saved: the
+    ''' result is False. Any exception in the Try block resets the settings listed in the Catch to
+    ''' defaults.
     ''' </summary>
-    Sub SaveSettings()
+    Function SaveSettings() As Boolean
+        If Not IsNumeric(txtDays.Text) OrElse boxSkin.SelectedIndex < 0 Then
+            MessageBox.Show("Please enter a number of days for the date filter and choose a skin.", "Alert", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
+        End If
         Try
             UpdateLog("Saving settings")
 
@@ -117,11 +122,12 @@ Public Class frmSettings
                 .SkinFilename = appLocation & "Skins" & DirChar & "Default" & DirChar & "skin.xml"
                 .ResultsFontStyle = FontStyle.Regular
                 .ResultsFontSize = 8.25F
-                .ResultsFontFamilyName = FontFamily.GenericSansSerif.ToString
+                .ResultsFontFamilyName = FontFamily.GenericSansSerif.Name
                 .OnlyShowOnClick = False
             End With
         End Try
-    End Sub
+        Return True
+    End Function
 
     Sub LoadSettings()
         UpdateLog("Loading settings")
@@ -193,9 +199,8 @@ Public Class frmSettings
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Call SaveSettings()
-        ' SaveSettings handles its own exceptions, so the form always closes.
-        Me.Close()
+        ' The form stays open while the user's entries cannot be saved.
+        If SaveSettings() Then Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
