@@ -501,20 +501,20 @@ Module Module1
         newSkin.SerializeSkin(appLocation & "Skins" & DirChar & newSkin.Name & DirChar & "skin.xml")
     End Sub
 
-    Dim f As Double
+    Dim lastClockTicks As Double
     ''' <summary>
     ''' Returns the seconds since the previous call, and 0 on the very first call. Main ignores the
     ''' result, so its calls only reset the mark.
     ''' </summary>
     Function clockit() As Double
-        If f = 0 Then
+        If lastClockTicks = 0 Then
             clockit = 0
         Else
             ' Ticks are 100-nanosecond units, so dividing by 10,000,000 gives seconds. For
             ' example, 15,000,000 ticks between calls returns 1.5.
-            clockit = (Date.Now.Ticks - f) / 10000000
+            clockit = (Date.Now.Ticks - lastClockTicks) / 10000000
         End If
-        f = Date.Now.Ticks
+        lastClockTicks = Date.Now.Ticks
     End Function
 
     Sub ShowSettings()
@@ -679,7 +679,7 @@ Module Module1
         Dim sr As StreamReader
         Dim s As String
         Dim first, last, startpos As Integer
-        Dim ent, desc As String
+        Dim ext, groupName As String
         Dim entrycount As Integer
         Dim temp() As String
         Dim ent1 As String
@@ -717,12 +717,10 @@ Module Module1
                 ent1 = temp(i)
                 If ent1 = "" Then Exit For
 
-                ' Here desc receives the extension, used as the key, and ent receives the group,
-                ' used as the value.
-                desc = ExtractValue(ent1, "<extension>", "</extension>")
-                ent = ExtractValue(ent1, "<group>", "</group>")
+                ext = ExtractValue(ent1, "<extension>", "</extension>")
+                groupName = ExtractValue(ent1, "<group>", "</group>")
 
-                If Not ht.Contains(desc) Then ht.Add(desc, ent)
+                If Not ht.Contains(ext) Then ht.Add(ext, groupName)
             Next
 
             Return ht
@@ -1100,11 +1098,11 @@ Module Module1
         'so parsing it out and putting it in the preferences file is a good idea.
         Try
             Dim key As RegistryKey
-            Dim guid As String
+            Dim searchUrl As String
             key = Registry.CurrentUser.OpenSubKey("Software\Google\Google Desktop\API\")
-            guid = key.GetValue("search_url")
+            searchUrl = key.GetValue("search_url")
             key.Close()
-            Return guid
+            Return searchUrl
         Catch ex As Exception
             MessageBox.Show("There seems to be an error extracting the GDS search URL from the system registry.  Please enter a URL in the settings page (see the help file for more information).")
             Return ""
