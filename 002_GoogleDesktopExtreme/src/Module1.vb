@@ -225,7 +225,7 @@ Module Module1
                 ' again.
                 Settings.NewestVersion = temp
                 'ask to download new version now
-                Select Case MessageBox.Show("An update to Google Desktop Extreme (version " & temp & ") is available." & ChrW(13) & ChrW(10) & "Would you like to download it now?", "Update Available", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                Select Case MessageBox.Show("An update to Google Desktop Extreme (version " & temp & ") is available." & vbCrLf & "Would you like to download it now?", "Update Available", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                     ' Only Yes and No change anything. Closing the box returns Cancel, which
                     ' leaves SkipVersion as it is, so the same version is offered again after 14
                     ' days.
@@ -510,9 +510,8 @@ Module Module1
         If lastClockTicks = 0 Then
             clockit = 0
         Else
-            ' Ticks are 100-nanosecond units, so dividing by 10,000,000 gives seconds. For
-            ' example, 15,000,000 ticks between calls returns 1.5.
-            clockit = (Date.Now.Ticks - lastClockTicks) / 10000000
+            ' For example, 15,000,000 ticks between calls returns 1.5 seconds.
+            clockit = (Date.Now.Ticks - lastClockTicks) / TimeSpan.TicksPerSecond
         End If
         lastClockTicks = Date.Now.Ticks
     End Function
