@@ -3,7 +3,7 @@ Imports System.IO
 
 Public Class GDX : Implements ICustomSearch
 
-    Public Shadows Function Run(ByVal q As String, ByVal browser_type As OutputType) As String Implements Google.Desktop.ICustomSearch.Run
+    Public Function Run(ByVal q As String, ByVal browser_type As OutputType) As String Implements Google.Desktop.ICustomSearch.Run
 
         Dim query_path As String
 
@@ -102,17 +102,17 @@ Public Class GDX : Implements ICustomSearch
 
         ' On success the query text is returned unchanged; failures return fixed message
         ' strings instead.
-        Return (q)
+        Return q
 
     End Function
 
-    Public Shadows Function GetOutputType() As OutputType Implements ICustomSearch.GetOutputType
+    Public Function GetOutputType() As OutputType Implements ICustomSearch.GetOutputType
 
         GetOutputType = OutputType.BROWSER
 
     End Function
 
-    Public Shadows Function Title() As String Implements ICustomSearch.Title
+    Public Function Title() As String Implements ICustomSearch.Title
         Return "Google Desktop Extreme"
 
     End Function

@@ -510,7 +510,7 @@ Public Class Form1
                 If Engine IsNot Nothing Then Engine = Nothing
             End SyncLock
         Else
-            Dim t As String = txtQuery.Text.Trim(CChar(" "))
+            Dim t As String = txtQuery.Text.Trim(" "c)
             ' The comparison uses the trimmed text, so typing "foo " after "foo" gives "foo" both
             ' times and no new search runs.
             If lasttext = t Then Exit Sub

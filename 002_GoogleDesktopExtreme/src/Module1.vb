@@ -254,9 +254,8 @@ Module Module1
     ''' </summary>
     Sub OnSearchComplete(ByVal querytext As String, ByVal eng As SearchEngine) Handles Engine.SearchComplete
         'use this code for when we have the engine in the module
-        Dim sync As String = lock
         'the next line of code will only let one thread enter at a time
-        SyncLock (sync)
+        SyncLock lock
             UpdateLog("Search complete.")
             If eng.Results Is Nothing Then
                 UpdateLog("Search Results: " & querytext & ", 0 items")
@@ -546,8 +545,8 @@ Module Module1
                 ' Keys and values are written as-is, with no XML escaping. The loaders read them
                 ' back by plain substring search, so text containing a tag string such as
                 ' "</entry>" does not come back unchanged.
-                sw.WriteLine("" & vbTab & "<extension>" & temp(i).Key & "</extension>")
-                sw.WriteLine("" & vbTab & "<description>" & temp(i).Value & "</description>")
+                sw.WriteLine(vbTab & "<extension>" & temp(i).Key & "</extension>")
+                sw.WriteLine(vbTab & "<description>" & temp(i).Value & "</description>")
                 sw.WriteLine("</entry>")
             Next
 
@@ -652,8 +651,8 @@ Module Module1
             ht.CopyTo(temp, 0)
             For i = 0 To temp.Length - 1
                 sw.WriteLine("<entry>")
-                sw.WriteLine("" & vbTab & "<extension>" & temp(i).Key & "</extension>")
-                sw.WriteLine("" & vbTab & "<group>" & temp(i).Value & "</group>")
+                sw.WriteLine(vbTab & "<extension>" & temp(i).Key & "</extension>")
+                sw.WriteLine(vbTab & "<group>" & temp(i).Value & "</group>")
                 sw.WriteLine("</entry>")
             Next
 
@@ -836,7 +835,7 @@ Module Module1
             For i = 0 To temp.Length - 1
                 sw.WriteLine("<entry>")
                 ' Only keys are written, because the values are always Nothing.
-                sw.WriteLine("" & vbTab & "<autocomplete>" & temp(i).Key & "</autocomplete>")
+                sw.WriteLine(vbTab & "<autocomplete>" & temp(i).Key & "</autocomplete>")
                 sw.WriteLine("</entry>")
             Next
 
@@ -1133,8 +1132,6 @@ Module Module1
 
         UpdateLog("Attempting to start GDS")
 
-        Dim t As Thread
-        t = Thread.CurrentThread
         Try
             Dim gdsloc As String = GetGoogleDirectoryRegKey("install_dir")
             ' install_dir comes back ending with a separator, so the file name can be appended
@@ -1175,9 +1172,6 @@ Module Module1
         'It's meant to somewhat smoothly stop GDS before I start messing with the index files
 
         UpdateLog("Attempting to quit GDS...")
-
-        Dim t As Thread
-        t = Thread.CurrentThread
 
         Dim procs() As Process = Process.GetProcesses
         Dim pname As String

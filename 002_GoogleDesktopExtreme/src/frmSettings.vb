@@ -242,7 +242,7 @@ Public Class frmSettings
     End Sub
 
     Private Sub btnPayPal_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPayPal.MouseMove
-        Cursor.Current = Cursors.Hand()
+        Cursor.Current = Cursors.Hand
     End Sub
 
     Private Sub btnPayPal_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPayPal.MouseLeave
